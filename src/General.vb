@@ -1,6 +1,8 @@
 Imports System.IO
 Imports System.Text
 Module General
+    'ゲームのEXEのパス
+    Public Exepath As String
     Public Function ZeroFill(Num) As String
         Return Num.ToString.PadLeft(4, "0"c)
     End Function
