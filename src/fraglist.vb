@@ -1,6 +1,6 @@
 Imports System.IO
 Public Class fraglist
-    Private ReadOnly SettingPath As String = Path.Combine(My.Application.Info.DirectoryPath, "setting.ini")
+    Friend ReadOnly SettingPath As String = Path.Combine(My.Application.Info.DirectoryPath, "setting.ini")
     ' チェック列の並び(GetMyFragsと同じ順)
     Private ReadOnly FragColumns() As Sprite.Frags = {Sprite.Frags.Frag0x1000, Sprite.Frags.KilledAfterScript, Sprite.Frags.SearchAfterScript, Sprite.Frags.ShowFragEnable, Sprite.Frags.ShowFragUnEnable, Sprite.Frags.TouchAfterScript}
 
