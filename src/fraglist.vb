@@ -56,14 +56,15 @@ Public Class fraglist
         If MapGrid.CurrentRow Is Nothing Then Exit Sub
         SpriteGrid.Rows.Clear()
         TscBox.Text = ""
-        If File.Exists(StagePath(".pxe")) Then
-            For Each S As Sprite In ReadPXE(StagePath(".pxe"))
+        Dim Pxe As String = StagePath(".pxe"), Tsc As String = StagePath(".tsc")
+        If File.Exists(Pxe) Then
+            For Each S As Sprite In ReadPXE(Pxe)
                 Dim F() As Boolean = S.GetMyFrags
                 ' 列のないフラグも書き戻すために元の値をTagに残す
                 SpriteGrid.Rows(SpriteGrid.Rows.Add(S.X, S.Y, S.FragID, S.EventID, S.SpriteID, F(0), F(1), F(2), F(3), F(4), F(5))).Tag = S.Frag
             Next
         End If
-        If File.Exists(StagePath(".tsc")) Then TscBox.Text = DecodeTsc(StagePath(".tsc"))
+        If File.Exists(Tsc) Then TscBox.Text = DecodeTsc(Tsc)
     End Sub
 
     Private Sub PxeWriteButton_Click(sender As Object, e As EventArgs) Handles PxeWriteButton.Click
