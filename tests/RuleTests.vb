@@ -1,4 +1,3 @@
-Imports System.Text
 ''' <summary>
 ''' 仕事が頼るモジュールの決まり: マップ表、.pxe、.tsc、設定ファイル
 ''' </summary>
