@@ -59,20 +59,11 @@ Public Module EXEMapReader
     ''' </summary>
     Sub MapDataWrite(ByVal Path As String, ByVal MapStr() As Mapdata)
         Dim InputBytes() As Byte = My.Computer.FileSystem.ReadAllBytes(Path)
-        Dim TextString As String = ""
-
-        Dim flatFlg As Boolean
         Dim STriPos As Integer = 1478672
-        Dim EndFlg As Boolean = False
-        Dim SearchOffset As Integer = 0
 
-        Dim TempBytes() As Byte
         ' Field widths in record order; they sum to 200, one record. The offset of field j is
         ' ArraySUM(ByteLenght, j), e.g. background at 32+32+4 = 68 and boss at 164.
         Dim ByteLenght() As Integer = {32, 32, 4, 32, 32, 32, 1, 35}
-
-        flatFlg = False
-        ReDim TempBytes(0)
 
         For i As Integer = 0 To MapStr.Length - 1
             For j As Integer = 0 To ByteLenght.Length - 1
@@ -83,8 +74,6 @@ Public Module EXEMapReader
                     Case 6, 2
                         ReDim U(0)
                         U(0) = MapStr(i).Param(j)
-                    Case 3, 5
-                        U = System.Text.Encoding.GetEncoding("Shift_Jis").GetBytes(MapStr(i).Param(j))
                     Case Else
                         U = System.Text.Encoding.GetEncoding("Shift_Jis").GetBytes(MapStr(i).Param(j))
                 End Select
