@@ -12,7 +12,7 @@ Public Module EXEMapReader
 
         Public ReadOnly Property Param() As Array
             Get
-                ' The order must match ByteLenght, because the writer indexes both with the same
+                ' The order must match ByteLength, because the writer indexes both with the same
                 ' j.
                 Return {TileSet, IDName, Int(DrawingMode), BackGround, NPCSet1, NPCSet2, Int(BossSet), MapName}
             End Get
@@ -59,14 +59,14 @@ Public Module EXEMapReader
     ''' </summary>
     Sub MapDataWrite(ByVal Path As String, ByVal MapStr() As Mapdata)
         Dim InputBytes() As Byte = My.Computer.FileSystem.ReadAllBytes(Path)
-        Dim STriPos As Integer = 1478672
+        Dim TableStart As Integer = 1478672
 
         ' Field widths in record order; they sum to 200, one record. The offset of field j is
-        ' ArraySUM(ByteLenght, j), e.g. background at 32+32+4 = 68 and boss at 164.
-        Dim ByteLenght() As Integer = {32, 32, 4, 32, 32, 32, 1, 35}
+        ' ArraySUM(ByteLength, j), e.g. background at 32+32+4 = 68 and boss at 164.
+        Dim ByteLength() As Integer = {32, 32, 4, 32, 32, 32, 1, 35}
 
         For i As Integer = 0 To MapStr.Length - 1
-            For j As Integer = 0 To ByteLenght.Length - 1
+            For j As Integer = 0 To ByteLength.Length - 1
                 Dim U As Byte()
                 Select Case j
                     ' One value byte; the rest of the 4-byte draw mode field is zero-filled. Enum
@@ -77,13 +77,13 @@ Public Module EXEMapReader
                     Case Else
                         U = System.Text.Encoding.GetEncoding("Shift_Jis").GetBytes(MapStr(i).Param(j))
                 End Select
-                For k As Integer = 0 To ByteLenght(j) - 1
+                For k As Integer = 0 To ByteLength(j) - 1
                     ' Shorter text is padded with zeros, which the reader treats as the end of the
                     ' text. Longer text is cut at the field width.
                     If k > U.Length - 1 Then
-                        InputBytes(STriPos + (i * 200) + ArraySUM(ByteLenght, j) + k) = 0
+                        InputBytes(TableStart + (i * 200) + ArraySUM(ByteLength, j) + k) = 0
                     Else
-                        InputBytes(STriPos + (i * 200) + ArraySUM(ByteLenght, j) + k) = U(k)
+                        InputBytes(TableStart + (i * 200) + ArraySUM(ByteLength, j) + k) = U(k)
                     End If
                 Next
             Next
@@ -91,7 +91,7 @@ Public Module EXEMapReader
 
         ' A 200-byte run of 255 after the last record marks the end of the table for MapDataRead.
         For l As Integer = 0 To 199
-            InputBytes(STriPos + (MapStr.Length * 200) + l) = 255
+            InputBytes(TableStart + (MapStr.Length * 200) + l) = 255
         Next
 
 
@@ -101,24 +101,24 @@ Public Module EXEMapReader
         Dim InputBytes() As Byte = My.Computer.FileSystem.ReadAllBytes(Path)
         Dim TextString As String = ""
 
-        Dim flatFlg As Boolean
-        Dim STriPos As Integer = 1478672
+        Dim EmptyFlg As Boolean
+        Dim TableStart As Integer = 1478672
         Dim EndFlg As Boolean = False
         Dim SearchCounter As Integer = 0
         Dim SearchOffset As Integer = 0
 
         Dim TempBytes() As Byte
-        Dim ByteLenght() As Integer = {32, 32, 4, 32, 32, 32, 1, 35}
+        Dim ByteLength() As Integer = {32, 32, 4, 32, 32, 32, 1, 35}
 
-        flatFlg = False
+        EmptyFlg = False
         ReDim TempBytes(0)
 
         ReDim MapStr(-1)
         While EndFlg <> True
             ReDim Preserve MapStr(SearchOffset)
-            For i As Integer = 0 To ByteLenght.Length - 1
-                ReDim TempBytes(ByteLenght(i) - 1)
-                Array.Copy(InputBytes, STriPos + ArraySUM(ByteLenght, i) + (200 * SearchCounter), TempBytes, 0, ByteLenght(i))
+            For i As Integer = 0 To ByteLength.Length - 1
+                ReDim TempBytes(ByteLength(i) - 1)
+                Array.Copy(InputBytes, TableStart + ArraySUM(ByteLength, i) + (200 * SearchCounter), TempBytes, 0, ByteLength(i))
                 ' A field of all 255 is the end marker. The slot just added is removed, so an
                 ' empty table gives an empty array.
                 If TempBytes.Min = 255 Then
@@ -134,7 +134,7 @@ Public Module EXEMapReader
                     Case 1 'NameID
                         MapStr(SearchOffset).IDName = TextString
                         If TextString.IndexOf("\empty") = 0 Then
-                            flatFlg = True
+                            EmptyFlg = True
                         End If
                     Case 2 'Drawmode
                         MapStr(SearchOffset).DrawingMode = TempBytes(0)
@@ -154,8 +154,8 @@ Public Module EXEMapReader
             SearchCounter += 1
             ' A "\empty" record is not kept: SearchOffset stays put, so the next record overwrites
             ' its slot. SearchCounter still moves to the next 200 bytes.
-            If flatFlg = True Then
-                flatFlg = False
+            If EmptyFlg = True Then
+                EmptyFlg = False
             Else
                 ' MapIndex counts kept maps only, so it can differ from the record's position in
                 ' the file.
