@@ -111,7 +111,6 @@ Public Module EXEMapReader
         Dim ByteLength() As Integer = {32, 32, 4, 32, 32, 32, 1, 35}
 
         EmptyFlg = False
-        ReDim TempBytes(0)
 
         ReDim MapStr(-1)
         While EndFlg <> True
@@ -150,7 +149,6 @@ Public Module EXEMapReader
                         MapStr(SearchOffset).MapName = TextString
                 End Select
             Next
-            ReDim TempBytes(199)
             SearchCounter += 1
             ' A "\empty" record is not kept: SearchOffset stays put, so the next record overwrites
             ' its slot. SearchCounter still moves to the next 200 bytes.
