@@ -15,23 +15,23 @@ Public Module TSCLoader
     ''' </summary>
     Private Function Decoder(bytes() As Byte) As String
         Dim len As Int64 = bytes.Length
-        Dim code As Byte
-        Dim secondcode As Int64
+        Dim Key As Byte
+        Dim KeyIndex As Int64
         ' The mask clears the lowest bit, which gives len \ 2 for lengths below 2^28. Lengths 10
         ' and 11 both use index 5.
-        secondcode = (len And 268435454) \ 2
+        KeyIndex = (len And 268435454) \ 2
 
-        code = bytes(secondcode)
+        Key = bytes(KeyIndex)
 
         Dim retbyte(bytes.Length - 1) As Byte
 
         For i As Integer = 0 To bytes.Length - 1
-            If i = secondcode Then
+            If i = KeyIndex Then
                 retbyte(i) = bytes(i)
             Else
                 ' Adding 256 keeps the value non-negative before masking, so key &H10 turns &H05
                 ' into &HF5.
-                retbyte(i) = ((256 + bytes(i) - CInt(code)) And &HFF)
+                retbyte(i) = ((256 + bytes(i) - Key) And &HFF)
             End If
         Next
         Return ConvertByteArrayToString(retbyte)
@@ -50,22 +50,22 @@ Public Module TSCLoader
     ''' </summary>
     Private Function Encoder(bytes() As Byte) As Byte()
         Dim len As Int64 = bytes.Length
-        Dim code As Byte
-        Dim secondcode As Int64
-        secondcode = (len And 268435454) \ 2
+        Dim Key As Byte
+        Dim KeyIndex As Int64
+        KeyIndex = (len And 268435454) \ 2
 
-        code = bytes(secondcode)
+        Key = bytes(KeyIndex)
 
         Dim retbyte(bytes.Length - 1) As Byte
         For i As Integer = 0 To bytes.Length - 1
-            If i = secondcode Then
+            If i = KeyIndex Then
                 retbyte(i) = bytes(i)
             Else
-                retbyte(i) = (256 + bytes(i) + CInt(code)) And &HFF
+                retbyte(i) = (256 + bytes(i) + Key) And &HFF
             End If
         Next
 
-        Return retbyte.Clone
+        Return retbyte
     End Function
     Private Function ConvertByteArrayToString(byteArray As Byte()) As String
 
