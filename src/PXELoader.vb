@@ -1,5 +1,5 @@
 Public Module PXELoader
-#Region "Structor"
+#Region "Structure"
     ''' <summary>
     ''' One 12-byte record of the file, with every field stored as an unsigned 16-bit value.
     ''' </summary>
@@ -128,13 +128,13 @@ Public Module PXELoader
     ''' </summary>
     Public Function ReadPXE(Path As String) As Sprite()
         Dim bytes() As Byte = My.Computer.FileSystem.ReadAllBytes(Path)
-        Dim BtoI As Integer
+        Dim Count As Integer
         Dim buffer(3) As Byte
         Array.ConstrainedCopy(bytes, 4, buffer, 0, 4)
-        BtoI = ByteToInt(buffer)
-        Dim result(BtoI - 1) As Sprite
+        Count = ByteToInt(buffer)
+        Dim result(Count - 1) As Sprite
         Dim TmpInt As Integer = 0
-        For i As Integer = 0 To BtoI - 1
+        For i As Integer = 0 To Count - 1
             For j As Integer = 0 To 5
                 ' Only buffer(0) and buffer(1) are overwritten. buffer(2) and buffer(3) still hold
                 ' the count's upper bytes, so fields read correctly only while the count is below
