@@ -82,12 +82,12 @@ Module General
     ''' &amp;H12}. Int must be 0 to 256^N - 1, or a byte overflows and throws.
     ''' </summary>
     Public Function IntToNByte(Int As Integer, N As Integer) As Byte()
-        Dim HalfData As Integer
+        Dim ByteValue As Integer
         Dim ReturnD(N - 1) As Byte
         For i As Integer = N - 1 To 0 Step -1
-            HalfData = Int \ (256 ^ i)
-            ReturnD(i) = HalfData
-            Int = Int - 256 ^ i * HalfData
+            ByteValue = Int \ (256 ^ i)
+            ReturnD(i) = ByteValue
+            Int = Int - 256 ^ i * ByteValue
         Next
         Return ReturnD
     End Function
